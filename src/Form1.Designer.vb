@@ -39,7 +39,7 @@ Partial Class form1
         Me.WebBrowser1.ScriptErrorsSuppressed = True
         Me.WebBrowser1.Size = New System.Drawing.Size(1010, 565)
         Me.WebBrowser1.TabIndex = 0
-        Me.WebBrowser1.Url = New System.Uri("http://210.42.121.241/", System.UriKind.Absolute)
+        Me.WebBrowser1.Url = New System.Uri(ConfigurationManager.AppSettings("EduSystemUrl"), System.UriKind.Absolute)
         '
         'MenuStrip1
         '

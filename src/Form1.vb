@@ -52,7 +52,8 @@ Public Class form1
         ' After login, jump straight to the grade report. That load raises DocumentCompleted again
         ' and is handled by the title check below.
         If InStr(WebBrowser1.Document.Title, "武汉大学教务部") <> 0 Then
-            WebBrowser1.Navigate("http://210.42.121.241/servlet/Svlt_QueryStuScore?year=0&term=&learnType=&scoreFlag=0&t=")
+            WebBrowser1.Navigate(ConfigurationManager.AppSettings("EduSystemUrl") & "servlet/Svlt_QueryStuScore?year=0&term=&learnType=&scoreFlag=0&t=")
+            Exit Sub
         End If
         If InStr(WebBrowser1.Document.Title, "我的成绩单") <> 0 Then
             Dim CourseNum As Object
@@ -138,7 +139,7 @@ Public Class form1
 
                         For n = 1 To 10 Step 1
 
-                            ItemData(i - 1, n) = dataline(n - 1)
+                            ItemData(i - 1 - delta, n) = dataline(n - 1)
                             If (n = 3) Then
                                 If CourseDictionary.Exists(dataline(n - 1)) = False Then
                                     CourseDictionary.add(dataline(n - 1), dataline(n - 1))
@@ -156,9 +157,8 @@ Public Class form1
                         delta = delta + 1
                     End If
                 Next
-                ' Only the first CourseNum rows of ItemData are summed later. This matches the
-                ' filled rows only when the in-progress rows come last, because skipped rows leave
-                ' their slots empty.
+                ' Only the first CourseNum rows of ItemData are summed later. Each skipped row
+                ' moves the graded rows after it up by one, so those are the filled rows.
                 CourseNum = CourseNum - delta
                 Dim CourseArray
                 CourseArray = CourseDictionary.Keys()
@@ -291,7 +291,7 @@ Public Class form1
     End Sub
 
     Private Sub 返回登录页ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 返回登录页ToolStripMenuItem.Click
-        WebBrowser1.Navigate("http://210.42.121.241/")
+        WebBrowser1.Navigate(ConfigurationManager.AppSettings("EduSystemUrl"))
     End Sub
 
     Private Sub 关于本程序ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 关于本程序ToolStripMenuItem.Click

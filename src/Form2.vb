@@ -66,6 +66,7 @@ Public Class Form2
         Dim existDataGradeType, existDataCourseTypeNature, existDataCourseTypeTaking
         Dim existCourseTypeCourseNature, existCourseTypeCourseTaking, existDataCourseTypeScore
         Dim i, k
+        Dim existKey
         ' The first two dictionaries start as sets of distinct keys. Their values are later reset
         ' to 0 and reused as GPA-point sums.
         existDataGradeType = CreateObject("Scripting.Dictionary")  '课程类型 GPA key=课程类型
@@ -135,7 +136,7 @@ Public Class Form2
         TotalCredit = 0
         TotalCourse = 0
 
-        Dim ScoreCourseItem = 0
+        Dim ScoreCourseItem As Double = 0
 
         If Err.Number = 0 Then
             For i = 1 To DataGridView1.Rows.Count
