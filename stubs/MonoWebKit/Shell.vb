@@ -1,3 +1,4 @@
+' Part of the stand-in browser engine: the build step that writes mono-webkit.dll, the assembly that Mono loads.
 Namespace Mono.WebKit
 
     ''' <summary>
