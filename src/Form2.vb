@@ -39,16 +39,16 @@ Public Class Form2
         ' ItemData column 4 into cell 5, and score from column 10 into cell 6.
         For row = 1 To UBound(form1.CourseData, 1) + 1
             If form1.ItemData(row - 1, 3) <> "" Then
-                DataGridView1.Rows.Add()
-                DataGridView1.Rows(row - 1).Cells(0).Value = form1.ItemData(row - 1, 3)
-                DataGridView1.Rows(row - 1).Cells(1).Value = form1.ItemData(row - 1, 8)
-                DataGridView1.Rows(row - 1).Cells(2).Value = form1.ItemData(row - 1, 9)
-                DataGridView1.Rows(row - 1).Cells(3).Value = form1.ItemData(row - 1, 7)
-                DataGridView1.Rows(row - 1).Cells(4).Value = form1.ItemData(row - 1, 2)
-                DataGridView1.Rows(row - 1).Cells(5).Value = form1.ItemData(row - 1, 4)
-                DataGridView1.Rows(row - 1).Cells(6).Value = form1.ItemData(row - 1, 10)
+                Dim gridRow = DataGridView1.Rows.Add()
+                DataGridView1.Rows(gridRow).Cells(0).Value = form1.ItemData(row - 1, 3)
+                DataGridView1.Rows(gridRow).Cells(1).Value = form1.ItemData(row - 1, 8)
+                DataGridView1.Rows(gridRow).Cells(2).Value = form1.ItemData(row - 1, 9)
+                DataGridView1.Rows(gridRow).Cells(3).Value = form1.ItemData(row - 1, 7)
+                DataGridView1.Rows(gridRow).Cells(4).Value = form1.ItemData(row - 1, 2)
+                DataGridView1.Rows(gridRow).Cells(5).Value = form1.ItemData(row - 1, 4)
+                DataGridView1.Rows(gridRow).Cells(6).Value = form1.ItemData(row - 1, 10)
                 ' Every loaded course starts out included in the calculation.
-                DataGridView1.Rows(row - 1).Cells(7).Value = True
+                DataGridView1.Rows(gridRow).Cells(7).Value = True
 
             End If
         Next

@@ -140,12 +140,12 @@ Public Class JobTests
 
     <Fact>
     Public Sub Form2_ListsForm1sCourses_AndCalculatesOverTheTickedOnes()
-        ' As form1 leaves them after a course in progress: the graded rows first, then empty ones.
-        Forms.form1.CourseData = New String(Courses.Length) {}
+        ' form1's graded rows, with a row of empty type before them and one after them: neither is listed.
+        Forms.form1.CourseData = New String(Courses.Length + 1) {}
         Forms.form1.ItemData = New Object(Courses.Length + 1, 10) {}
         For row = 0 To Courses.Length - 1
             For i = 0 To 6
-                Forms.form1.ItemData(row, {3, 4, 2, 7, 8, 9, 10}(i)) = Courses(row)(i)
+                Forms.form1.ItemData(row + 1, {3, 4, 2, 7, 8, 9, 10}(i)) = Courses(row)(i)
             Next
         Next
         Dim calculator = Forms.Form2
