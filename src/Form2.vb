@@ -62,19 +62,19 @@ Public Class Form2
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Runs in three steps: collect the distinct keys, sum the checked rows, then format the
         ' report.
-        Dim gradeTypeKeys, typeCreditKeys, termCreditKeys, termKeys
-        Dim existDataGradeType, existDataCourseTypeNature, existDataCourseTypeTaking
-        Dim existCourseTypeCourseNature, existCourseTypeCourseTaking, existDataCourseTypeScore
+        Dim courseTypeKeys, typeCreditKeys, termCreditKeys, termKeys
+        Dim courseTypeGpaPoints, termGpaPoints, termCredit
+        Dim courseTypeCredit, courseTypeScorePoints, termScorePoints
         Dim i, k
-        Dim existKey
+        Dim termKey
         ' The first two dictionaries start as sets of distinct keys. Their values are later reset
         ' to 0 and reused as GPA-point sums.
-        existDataGradeType = CreateObject("Scripting.Dictionary")  '课程类型 GPA key=课程类型
-        existDataCourseTypeNature = CreateObject("Scripting.Dictionary") '学期 GPA key=学年+学期
-        existCourseTypeCourseNature = CreateObject("Scripting.Dictionary")  '课程类型 学分 key=课程类型
-        existDataCourseTypeTaking = CreateObject("Scripting.Dictionary") '学期 学分 key=学年+学期
-        existCourseTypeCourseTaking = CreateObject("Scripting.Dictionary") '课程类型 成绩×学分 key=课程类型
-        existDataCourseTypeScore = CreateObject("Scripting.Dictionary") '学期 成绩×学分 key=学年+学期
+        courseTypeGpaPoints = CreateObject("Scripting.Dictionary")  '课程类型 GPA key=课程类型
+        termGpaPoints = CreateObject("Scripting.Dictionary") '学期 GPA key=学年+学期
+        courseTypeCredit = CreateObject("Scripting.Dictionary")  '课程类型 学分 key=课程类型
+        termCredit = CreateObject("Scripting.Dictionary") '学期 学分 key=学年+学期
+        courseTypeScorePoints = CreateObject("Scripting.Dictionary") '课程类型 成绩×学分 key=课程类型
+        termScorePoints = CreateObject("Scripting.Dictionary") '学期 成绩×学分 key=学年+学期
         ' Rows 1 to 4 hold: col 0 the label to search for, col 1 a hit flag, col 2 the sum of GPA
         ' times credit, col 3 the sum of credit, col 4 the sum of score times credit. Row 0 is
         ' unused.
@@ -103,31 +103,31 @@ Public Class Form2
         ' Keys come from every row, checked or not, so each type and term has an entry before any
         ' summing starts.
         For i = 1 To DataGridView1.Rows.Count
-            If existDataGradeType.Exists(DataGridView1.Rows(i - 1).Cells(0).Value) = False Then
-                existDataGradeType.add(DataGridView1.Rows(i - 1).Cells(0).Value, DataGridView1.Rows(i - 1).Cells(0).Value)
+            If courseTypeGpaPoints.Exists(DataGridView1.Rows(i - 1).Cells(0).Value) = False Then
+                courseTypeGpaPoints.add(DataGridView1.Rows(i - 1).Cells(0).Value, DataGridView1.Rows(i - 1).Cells(0).Value)
             End If
             ' The term key is the year text and term text joined with no separator, e.g. "A" & "1"
             ' gives "A1".
-            existKey = DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value
-            If existDataCourseTypeNature.Exists(existKey) = False Then
-                existDataCourseTypeNature.add(existKey, existKey)
+            termKey = DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value
+            If termGpaPoints.Exists(termKey) = False Then
+                termGpaPoints.add(termKey, termKey)
             End If
         Next i
-        gradeTypeKeys = existDataGradeType.Keys
-        termKeys = existDataCourseTypeNature.Keys
+        courseTypeKeys = courseTypeGpaPoints.Keys
+        termKeys = termGpaPoints.Keys
 
         If Err.Number = 0 Then
-            For i = 1 To existDataGradeType.Count
-                existCourseTypeCourseNature.Add(gradeTypeKeys(i - 1), 0)
-                existCourseTypeCourseTaking.Add(gradeTypeKeys(i - 1), 0)
+            For i = 1 To courseTypeGpaPoints.Count
+                courseTypeCredit.Add(courseTypeKeys(i - 1), 0)
+                courseTypeScorePoints.Add(courseTypeKeys(i - 1), 0)
                 ' The value is replaced by 0 here, so the entry now accumulates GPA points instead
                 ' of holding the type name.
-                existDataGradeType.Item(gradeTypeKeys(i - 1)) = 0
+                courseTypeGpaPoints.Item(courseTypeKeys(i - 1)) = 0
             Next
-            For i = 1 To existDataCourseTypeNature.Count
-                existDataCourseTypeTaking.Add(termKeys(i - 1), 0)
-                existDataCourseTypeScore.Add(termKeys(i - 1), 0)
-                existDataCourseTypeNature.Item(termKeys(i - 1)) = 0
+            For i = 1 To termGpaPoints.Count
+                termCredit.Add(termKeys(i - 1), 0)
+                termScorePoints.Add(termKeys(i - 1), 0)
+                termGpaPoints.Item(termKeys(i - 1)) = 0
             Next
         End If
 
@@ -149,17 +149,17 @@ Public Class Form2
                     ScoreCourseItem = form1.Score2GPA(DataGridView1.Rows(i - 1).Cells(6).Value) * DataGridView1.Rows(i - 1).Cells(5).Value + ScoreCourseItem
                     ScoreMultiplyCredit = DataGridView1.Rows(i - 1).Cells(6).Value * DataGridView1.Rows(i - 1).Cells(5).Value + ScoreMultiplyCredit
 
-                    existDataCourseTypeNature.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value) = form1.Score2GPA(DataGridView1.Rows(i - 1).Cells(6).Value) * DataGridView1.Rows(i - 1).Cells(5).Value + existDataCourseTypeNature.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value)
+                    termGpaPoints.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value) = form1.Score2GPA(DataGridView1.Rows(i - 1).Cells(6).Value) * DataGridView1.Rows(i - 1).Cells(5).Value + termGpaPoints.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value)
 
-                    existDataCourseTypeTaking.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value) = DataGridView1.Rows(i - 1).Cells(5).Value + existDataCourseTypeTaking.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value)
+                    termCredit.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value) = DataGridView1.Rows(i - 1).Cells(5).Value + termCredit.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value)
 
-                    existDataCourseTypeScore.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value) = DataGridView1.Rows(i - 1).Cells(6).Value * DataGridView1.Rows(i - 1).Cells(5).Value + existDataCourseTypeScore.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value)
+                    termScorePoints.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value) = DataGridView1.Rows(i - 1).Cells(6).Value * DataGridView1.Rows(i - 1).Cells(5).Value + termScorePoints.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value)
 
-                    existDataGradeType.Item(DataGridView1.Rows(i - 1).Cells(0).Value) = form1.Score2GPA(DataGridView1.Rows(i - 1).Cells(6).Value) * DataGridView1.Rows(i - 1).Cells(5).Value + existDataGradeType.Item(DataGridView1.Rows(i - 1).Cells(0).Value)
+                    courseTypeGpaPoints.Item(DataGridView1.Rows(i - 1).Cells(0).Value) = form1.Score2GPA(DataGridView1.Rows(i - 1).Cells(6).Value) * DataGridView1.Rows(i - 1).Cells(5).Value + courseTypeGpaPoints.Item(DataGridView1.Rows(i - 1).Cells(0).Value)
 
-                    existCourseTypeCourseNature.Item(DataGridView1.Rows(i - 1).Cells(0).Value) = DataGridView1.Rows(i - 1).Cells(5).Value + existCourseTypeCourseNature.Item(DataGridView1.Rows(i - 1).Cells(0).Value)
+                    courseTypeCredit.Item(DataGridView1.Rows(i - 1).Cells(0).Value) = DataGridView1.Rows(i - 1).Cells(5).Value + courseTypeCredit.Item(DataGridView1.Rows(i - 1).Cells(0).Value)
 
-                    existCourseTypeCourseTaking.Item(DataGridView1.Rows(i - 1).Cells(0).Value) = DataGridView1.Rows(i - 1).Cells(6).Value * DataGridView1.Rows(i - 1).Cells(5).Value + existCourseTypeCourseTaking.Item(DataGridView1.Rows(i - 1).Cells(0).Value)
+                    courseTypeScorePoints.Item(DataGridView1.Rows(i - 1).Cells(0).Value) = DataGridView1.Rows(i - 1).Cells(6).Value * DataGridView1.Rows(i - 1).Cells(5).Value + courseTypeScorePoints.Item(DataGridView1.Rows(i - 1).Cells(0).Value)
                     For k = 1 To 4
                         ' Matching uses InStr, so a course type whose text contains two labels,
                         ' such as both 专业 and 必修, is added to both groups.
@@ -204,36 +204,36 @@ Public Class Form2
                 End If
             Next
         End If
-        typeCreditKeys = existCourseTypeCourseNature.Keys
+        typeCreditKeys = courseTypeCredit.Keys
         message = message & vbCrLf
 
-        For i = 1 To existDataGradeType.count
+        For i = 1 To courseTypeGpaPoints.count
             ' Course types with zero checked credit are omitted from the report, and their
             ' division is skipped.
-            If existCourseTypeCourseNature.Item(gradeTypeKeys(i - 1)) <> 0 Then
-                message = message & gradeTypeKeys(i - 1)
+            If courseTypeCredit.Item(courseTypeKeys(i - 1)) <> 0 Then
+                message = message & courseTypeKeys(i - 1)
                 message = message & "GPA:"
-                message = message & FormatNumber(existDataGradeType.Item(gradeTypeKeys(i - 1)) / existCourseTypeCourseNature.Item(gradeTypeKeys(i - 1)), 3)
-                message = message & ",    加权平均分:" & FormatNumber(existCourseTypeCourseTaking.Item(gradeTypeKeys(i - 1)) / existCourseTypeCourseNature.Item(gradeTypeKeys(i - 1)), 3)
-                message = message & ",    学分数:" & existCourseTypeCourseNature.Item(gradeTypeKeys(i - 1))
+                message = message & FormatNumber(courseTypeGpaPoints.Item(courseTypeKeys(i - 1)) / courseTypeCredit.Item(courseTypeKeys(i - 1)), 3)
+                message = message & ",    加权平均分:" & FormatNumber(courseTypeScorePoints.Item(courseTypeKeys(i - 1)) / courseTypeCredit.Item(courseTypeKeys(i - 1)), 3)
+                message = message & ",    学分数:" & courseTypeCredit.Item(courseTypeKeys(i - 1))
                 message = message & "," & vbCrLf
             End If
         Next
 
 
-        termCreditKeys = existDataCourseTypeTaking.Keys
+        termCreditKeys = termCredit.Keys
 
 
         message = message & vbCrLf
 
-        For i = 1 To existDataCourseTypeNature.count
+        For i = 1 To termGpaPoints.count
             ' Terms with zero checked credit are omitted in the same way.
-            If existDataCourseTypeTaking.Item(termKeys(i - 1)) <> 0 Then
+            If termCredit.Item(termKeys(i - 1)) <> 0 Then
                 message = message & termKeys(i - 1)
                 message = message & "学期课程GPA:"
-                message = message & FormatNumber(existDataCourseTypeNature.Item(termKeys(i - 1)) / existDataCourseTypeTaking.Item(termKeys(i - 1)), 3)
-                message = message & ",        加权平均分:" & FormatNumber(existDataCourseTypeScore.Item(termKeys(i - 1)) / existDataCourseTypeTaking.Item(termKeys(i - 1)), 3)
-                message = message & ",        学分数:" & existDataCourseTypeTaking.Item(termKeys(i - 1))
+                message = message & FormatNumber(termGpaPoints.Item(termKeys(i - 1)) / termCredit.Item(termKeys(i - 1)), 3)
+                message = message & ",        加权平均分:" & FormatNumber(termScorePoints.Item(termKeys(i - 1)) / termCredit.Item(termKeys(i - 1)), 3)
+                message = message & ",        学分数:" & termCredit.Item(termKeys(i - 1))
                 message = message & "," & vbCrLf
             End If
         Next
