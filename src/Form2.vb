@@ -136,7 +136,7 @@ Public Class Form2
         TotalCredit = 0
         TotalCourse = 0
 
-        Dim ScoreCourseItem As Double = 0
+        Dim GpaMultiplyCredit As Double = 0
 
         If Err.Number = 0 Then
             For i = 1 To DataGridView1.Rows.Count
@@ -146,7 +146,7 @@ Public Class Form2
                     TotalCredit = DataGridView1.Rows(i - 1).Cells(5).Value + TotalCredit
                     ' GPA points are Score2GPA(score) times credit. For example, 3 credits at 4.0
                     ' plus 2 credits at 3.0 gives 18 points over 5 credits, a GPA of 3.6.
-                    ScoreCourseItem = form1.Score2GPA(DataGridView1.Rows(i - 1).Cells(6).Value) * DataGridView1.Rows(i - 1).Cells(5).Value + ScoreCourseItem
+                    GpaMultiplyCredit = form1.Score2GPA(DataGridView1.Rows(i - 1).Cells(6).Value) * DataGridView1.Rows(i - 1).Cells(5).Value + GpaMultiplyCredit
                     ScoreMultiplyCredit = DataGridView1.Rows(i - 1).Cells(6).Value * DataGridView1.Rows(i - 1).Cells(5).Value + ScoreMultiplyCredit
 
                     termGpaPoints.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value) = form1.Score2GPA(DataGridView1.Rows(i - 1).Cells(6).Value) * DataGridView1.Rows(i - 1).Cells(5).Value + termGpaPoints.Item(DataGridView1.Rows(i - 1).Cells(1).Value & DataGridView1.Rows(i - 1).Cells(2).Value)
@@ -176,7 +176,7 @@ Public Class Form2
         End If
         ' This is the overall credit-weighted GPA; the message lines below show it only when
         ' TotalCredit is nonzero.
-        GpaOfAllCourse = ScoreCourseItem / TotalCredit
+        GpaOfAllCourse = GpaMultiplyCredit / TotalCredit
         message = "课程总数:" & TotalCourse
         message = message & vbCrLf & "学分总数:" & TotalCredit
         If TotalCredit <> 0 Then message = message & vbCrLf & "全部课程GPA:" & FormatNumber(GpaOfAllCourse, 3)
