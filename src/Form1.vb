@@ -179,18 +179,16 @@ Public Class form1
                     Next
                 End If
 
-                ' ScoreSum is the credit total, AWPsum the sum of GPA times credit, and
-                ' CourseGPASum the sum of score times credit.
-                Dim CourseGPASum, ScoreSum, AWPsum, CourseWeightSum
-                CourseWeightSum = 0
-                CourseGPASum = 0
-                ScoreSum = 0
-                AWPsum = 0
+                Dim ScoreMultiplyCredit, TotalCredit, GpaMultiplyCredit, GpaOfAllCourse
+                GpaOfAllCourse = 0
+                ScoreMultiplyCredit = 0
+                TotalCredit = 0
+                GpaMultiplyCredit = 0
                 If (Err.Number) = 0 Then
                     For i = 1 To CourseNum Step 1
-                        ScoreSum = ItemData(i - 1, 4) + ScoreSum
-                        AWPsum = Score2GPA(ItemData(i - 1, 10)) * ItemData(i - 1, 4) + AWPsum
-                        CourseGPASum = ItemData(i - 1, 10) * ItemData(i - 1, 4) + CourseGPASum
+                        TotalCredit = ItemData(i - 1, 4) + TotalCredit
+                        GpaMultiplyCredit = Score2GPA(ItemData(i - 1, 10)) * ItemData(i - 1, 4) + GpaMultiplyCredit
+                        ScoreMultiplyCredit = ItemData(i - 1, 10) * ItemData(i - 1, 4) + ScoreMultiplyCredit
                         TermDictionary.Item(ItemData(i - 1, 8) & ItemData(i - 1, 9)) = Score2GPA(ItemData(i - 1, 10)) * ItemData(i - 1, 4) + TermDictionary.Item(ItemData(i - 1, 8) & ItemData(i - 1, 9))
                         CreditDictionaryByTerm.Item(ItemData(i - 1, 8) & ItemData(i - 1, 9)) = ItemData(i - 1, 4) + CreditDictionaryByTerm.Item(ItemData(i - 1, 8) & ItemData(i - 1, 9))
                         ScoreDictionaryByTerm.Item(ItemData(i - 1, 8) & ItemData(i - 1, 9)) = ItemData(i - 1, 10) * ItemData(i - 1, 4) + ScoreDictionaryByTerm.Item(ItemData(i - 1, 8) & ItemData(i - 1, 9))
@@ -214,11 +212,11 @@ Public Class form1
 
                 ' Credit-weighted GPA: credits 2 at 90 and 3 at 80 give (2*4 + 3*3)/5 = 3.4, and
                 ' the weighted score is (180 + 240)/5 = 84.
-                CourseWeightSum = AWPsum / ScoreSum
+                GpaOfAllCourse = GpaMultiplyCredit / TotalCredit
                 message = vbCrLf & "课程总数:" & CourseNum
-                message = message & vbCrLf & "学分总数:" & ScoreSum
-                message = message & vbCrLf & "全部课程GPA:" & FormatNumber(CourseWeightSum, 3)
-                message = message & vbCrLf & "全部课程加权平均分:" & FormatNumber(CourseGPASum / ScoreSum, 3)
+                message = message & vbCrLf & "学分总数:" & TotalCredit
+                message = message & vbCrLf & "全部课程GPA:" & FormatNumber(GpaOfAllCourse, 3)
+                message = message & vbCrLf & "全部课程加权平均分:" & FormatNumber(ScoreMultiplyCredit / TotalCredit, 3)
                 ' The category block appears only if at least one course matched one of the four
                 ' words.
                 If CourseCategoryInfo(1, 1) = 1 Or CourseCategoryInfo(2, 1) = 1 Or CourseCategoryInfo(3, 1) = 1 Or CourseCategoryInfo(4, 1) = 1 Then
