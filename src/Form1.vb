@@ -144,10 +144,10 @@ Public Class form1
                                 If CourseDictionary.Exists(dataline(n - 1)) = False Then
                                     CourseDictionary.add(dataline(n - 1), dataline(n - 1))
                                 End If
-                                Dim temp As Object
-                                temp = dataline(7) & dataline(8)
-                                If TermDictionary.Exists(temp) = False Then
-                                    TermDictionary.add(temp, temp)
+                                Dim termKey As Object
+                                termKey = dataline(7) & dataline(8)
+                                If TermDictionary.Exists(termKey) = False Then
+                                    TermDictionary.add(termKey, termKey)
                                 End If
                             End If
                         Next
