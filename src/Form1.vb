@@ -236,8 +236,6 @@ Public Class form1
                     Next
                 End If
 
-                Dim dianshu
-                dianshu = CreditDictionary.Keys()
                 message = message & vbCrLf
                 For i = 1 To CourseDictionary.count Step 1
                     message = message & CourseArray(i - 1)
@@ -253,7 +251,6 @@ Public Class form1
                     message = message & vbCrLf
                 Next
 
-                dianshu = CreditDictionaryByTerm.Keys()
                 message = message & vbCrLf
                 For i = 1 To TermDictionary.count Step 1
                     message = message & TermArray(i - 1)

@@ -62,7 +62,7 @@ Public Class Form2
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Runs in three steps: collect the distinct keys, sum the checked rows, then format the
         ' report.
-        Dim courseTypeKeys, typeCreditKeys, termCreditKeys, termKeys
+        Dim courseTypeKeys, termKeys
         Dim courseTypeGpaPoints, termGpaPoints, termCredit
         Dim courseTypeCredit, courseTypeScorePoints, termScorePoints
         Dim i, k
@@ -204,7 +204,6 @@ Public Class Form2
                 End If
             Next
         End If
-        typeCreditKeys = courseTypeCredit.Keys
         message = message & vbCrLf
 
         For i = 1 To courseTypeGpaPoints.count
@@ -219,9 +218,6 @@ Public Class Form2
                 message = message & "," & vbCrLf
             End If
         Next
-
-
-        termCreditKeys = termCredit.Keys
 
 
         message = message & vbCrLf
